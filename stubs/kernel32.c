@@ -23,8 +23,6 @@ static int open_handle, last_handle;
 
 static int number(const char *s)
 {
-    while (*s == ' ' || *s == '\t')
-        s++;
     return (int)strtol(s, NULL, (s[0] == '0' && (s[1] == 'x' || s[1] == 'X')) ? 16 : 10);
 }
 
