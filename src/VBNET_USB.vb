@@ -37,7 +37,7 @@ Module VBNET_USB
           ByVal lpSubKey As String, _
           ByVal ulOptions As Integer, _
           ByVal samDesired As Integer, _
-          ByVal phkResult As Integer) As Integer
+          ByRef phkResult As Integer) As Integer
    Public Declare Function RegQueryValueEx Lib "advapi32" Alias "RegQueryValueExA" _
          (ByVal hKey As Integer, _
           ByVal lpValueName As String, _
@@ -75,8 +75,9 @@ Module VBNET_USB
       Dim retString As String = NullString
       ' If the key is absent, Device is Nothing and GetValue raises an error, which is caught at
       ' OpenDeviceErr.
-      Dim Device As RegistryKey = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Norraren\USBIODS\Parameters\", True)
+      Dim Device As RegistryKey = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Norraren\USBIODS\Parameters\", False)
       DeviceName = Device.GetValue("DeviceName")
+      Device.Close()
       ' GetValue gives Nothing when the value is absent, and VB compares Nothing as equal to an
       ' empty string, so a missing value also lands here.
       If DeviceName = NullString Then
