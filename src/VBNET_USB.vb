@@ -185,8 +185,6 @@ SendPacketError:
    Public Function GetRegValue(ByVal hKey As Integer, ByVal lpszSubKey As String, ByVal szKey As String, ByVal szDefault As String) As String
 
       On Error GoTo ReadRegError
-      ' The result is the whole 255-character buffer, so the value is followed by its terminator
-      ' and padding. The length returned in lBuffer is not applied.
       Dim szBuffer As String
       Dim lBuffer As Integer
       Dim lDataType As Integer
@@ -213,8 +211,8 @@ SendPacketError:
       'now just examine the lResult value returned. If the registry
       'entry was found a 0 is returned...
       If lResult = 0 Then
-         'return whatever was in the buffer (already stored in szBuffer) ...
-         GetRegValue = szBuffer
+         'return the value, the length in lBuffer less its terminator...
+         GetRegValue = Left(szBuffer, lBuffer - 1)
       Else
          'otherwise there was a problem (most likely the requested key name
          'wasn ot found, so just return the default...
