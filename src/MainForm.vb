@@ -29,7 +29,7 @@ Public Class MainForm
         Dim RetPacket As RetPacketStructure
         RetPacket = SendPacket(packet)
         ' get and display serial number and firmware version 
-        LabelSerialNumber.Text = "SerialNumber: " & RetPacket.B3 * 1048576 + RetPacket.B2 * 256 * 256 + RetPacket.B1 * 256 + RetPacket.B0
+        LabelSerialNumber.Text = "SerialNumber: " & RetPacket.B3 * 16777216L + RetPacket.B2 * 256 * 256 + RetPacket.B1 * 256 + RetPacket.B0
         ' B4 is the version and B6/B5 with 2000 + B7 forms the date, e.g. B4=2, B5=3, B6=12, B7=9
         ' shows "2   12/3/2009".
         LabelVersion.Text = " Version: " & RetPacket.B4 & "   " & RetPacket.B6 & "/" & RetPacket.B5 & "/" & (2000 + RetPacket.B7)
