@@ -152,6 +152,8 @@ Public Class MainForm
         ' Any error in a poll shows a message box with the error number instead of ending the
         ' program.
         On Error GoTo ErrHandler
+        ' The timer stays off while this poll runs, so no tick comes while a message box is open.
+        KillTimer1()
         packet.MajorCmd = &HB
         packet.MinorCmd = 0
         packet.Length = 0
@@ -208,6 +210,7 @@ Public Class MainForm
             SW7.Checked = False
         End If
 
+        Timer1.Enabled = True
         Exit Sub
 ErrHandler:
         MsgBox("Timer1 ERROR #" & Str(Err) & Chr(13))
