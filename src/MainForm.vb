@@ -9,13 +9,11 @@ Public Class MainForm
         'Add any initialization after the InitializeComponent() call
 
         Dim packet As PacketStructure
-        Dim ret As Integer
         'Open device with Module code after initialization                            
-        ret = OpenDevice()
         ' A failed open closes the device and End stops the whole program at once, so the form
         ' never appears without a board.
-        If (ret = False) Then
-            ret = CloseDevice()
+        If Not OpenDevice() Then
+            CloseDevice()
             End
         End If
 
@@ -43,9 +41,7 @@ Public Class MainForm
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        Dim ret As Boolean
-
-        ret = CloseDevice()        '  close USB device
+        CloseDevice()        '  close USB device
 
         Me.Close()
 
@@ -69,8 +65,7 @@ Public Class MainForm
             packet.DataMSB = Num
         End If
 
-        Dim RetPacket As RetPacketStructure
-        RetPacket = SendPacket(packet)
+        SendPacket(packet)
 
     End Sub
 

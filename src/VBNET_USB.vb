@@ -72,7 +72,6 @@ Module VBNET_USB
       'Use Registry Values to store DeviceName
       On Error GoTo OpenDeviceErr
       Const NullString = ""
-      Dim retString As String = NullString
       ' If the key is absent, Device is Nothing and GetValue raises an error, which is caught at
       ' OpenDeviceErr.
       Dim Device As RegistryKey = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Norraren\USBIODS\Parameters\", False)
