@@ -208,7 +208,7 @@ Public Class MainForm
         Timer1.Enabled = True
         Exit Sub
 ErrHandler:
-        MsgBox("Timer1 ERROR #" & Str(Err) & Chr(13))
+        MsgBox("Timer1 ERROR #" & Str(Err.Number) & Chr(13))
     End Sub
 
     Sub KillTimer1()
